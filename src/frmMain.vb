@@ -235,6 +235,8 @@ INITEND:
                         Invoke(Sub() SetEventLabelVisible(False))
                         Invoke(Sub() SetButtonVerbindenEnabled(True))
                         Invoke(Sub() SetStatusText("Verbindung mit " & sTAPIServer & " getrennt."))
+                        ' Closing ends this loop and lets CheckConnectedClient see the connection as lost.
+                        client.Close()
                     End If
 
                     Application.DoEvents()
