@@ -17,8 +17,11 @@ Public Class ShownForm
     Public ReadOnly IniFile As String
     Private frm As frmMain
     Private ReadOnly thLoop As Thread
+    Private ReadOnly stopPeer As Action
 
-    Public Sub New(ByVal sServer As String, ByVal iPort As Integer)
+    ''' <param name="stopPeer">Ends the peer's side before the window closes, so that no listener thread is left reading.</param>
+    Public Sub New(ByVal sServer As String, ByVal iPort As Integer, Optional ByVal stopPeer As Action = Nothing)
+        Me.stopPeer = stopPeer
         Dim sAppData As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         Dim created As New ManualResetEvent(False)
 
@@ -91,6 +94,7 @@ Public Class ShownForm
 
     ''' <summary>Closes the window the way the program allows it (title "X"), once no connection is shown.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
+        If stopPeer IsNot Nothing Then stopPeer()
         If Closed Then Return
         WaitUntil(Function() Not Read(Function() frm.lblEvent.Visible), 5)
         Run(Sub()
@@ -132,5 +136,19 @@ Public Class Peer
 
     Public Sub WriteLine(ByVal sLine As String)
         writer.WriteLine(sLine)
+    End Sub
+
+    ''' <summary>Answers the registration and the first request for the last activity.</summary>
+    Public Sub Register(ByVal sActivity As String)
+        Accept()
+        Assert.Equal("REGISTER_ACTIVITYMONITOR", ReadLine())
+        WriteLine("REGISTER_ACTIVITYMONITOR_OK")
+        Assert.Equal("GET_LAST_ACTIVITY", ReadLine())
+        WriteLine(sActivity)
+    End Sub
+
+    Public Sub Close()
+        listener.Stop()
+        If writer IsNot Nothing Then writer.Close()
     End Sub
 End Class
