@@ -336,6 +336,8 @@ INITEND:
             MyBase.WndProc(m)
             Me.Close()
             Application.Exit()
+            ' Under Mono a tray icon left to its finalizer at process end hangs or crashes the exit.
+            ni.Dispose()
             End
         ElseIf m.Msg = WM_SETTEXT Then
             ' Meldung zum Beenden

@@ -85,12 +85,23 @@ Public Class ShownForm
 
     ''' <summary>Calls a non-public method of the form or a control, as Windows or the user would trigger it.</summary>
     Public Sub Raise(ByVal target As Object, ByVal sMethod As String, ParamArray args() As Object)
-        Dim t As Type = target.GetType()
-        Do Until t.GetMethod(sMethod, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, Array.ConvertAll(args, Function(a) a.GetType()), Nothing) IsNot Nothing
-            t = t.BaseType
-        Loop
-        Run(Sub() t.GetMethod(sMethod, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, Array.ConvertAll(args, Function(a) a.GetType()), Nothing).Invoke(target, args))
+        Dim method As MethodInfo = target.GetType().GetMethod(sMethod, BindingFlags.Instance Or BindingFlags.NonPublic)
+        Run(Sub() method.Invoke(target, args))
     End Sub
+
+    ''' <summary>Answers the dialog that the form opens on butBeenden, as its buttons do; returns the dialog's title.</summary>
+    Public Function AnswerBeenden(ByVal result As DialogResult) As String
+        Dim box As Form = Nothing
+
+        frm.BeginInvoke(New Action(Sub() frm.butBeenden.PerformClick()))
+        Assert.True(WaitUntil(Function()
+                                  box = Read(Function() Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(o) o IsNot frm))
+                                  Return box IsNot Nothing
+                              End Function))
+        Dim sTitle As String = box.Text
+        box.Invoke(New Action(Sub() box.DialogResult = result))
+        Return sTitle
+    End Function
 
     ''' <summary>Closes the window the way the program allows it (title "X"), once no connection is shown.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
