@@ -26,9 +26,9 @@ Public Class ShownForm
         Dim created As New ManualResetEvent(False)
 
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", sAppData)
-        Directory.CreateDirectory(Path.Combine(sAppData, "selnoTor"))
         IniFile = Path.Combine(sAppData, "selnoTor", "TAPI.ini")
         If sServer IsNot Nothing Then
+            Directory.CreateDirectory(Path.GetDirectoryName(IniFile))
             File.WriteAllText(IniFile, "[Client]" & vbCrLf & "ActivityMonitor_Server=" & sServer & vbCrLf & "ActivityMonitor_Port=" & iPort & vbCrLf)
         End If
 
