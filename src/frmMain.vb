@@ -363,7 +363,10 @@ INITEND:
                 streamw.Flush()
             End If
 
+            ' A server that accepts but never answers would hold the connect thread for good.
+            stream.ReadTimeout = 10000
             answer = streamr.ReadLine()
+            stream.ReadTimeout = Timeout.Infinite
             ' The reply must match exactly. A timeout, closed stream or any exception counts as
             ' failure.
             If answer = "REGISTER_ACTIVITYMONITOR_OK" Then
@@ -414,6 +417,11 @@ INITEND:
         End Try
 
         If Not bConnected Then
+            ' A connection attempt still running is left to finish; closing the client under it
+            ' would fail it and start a second one.
+            If thInitListener.IsAlive Then
+                Return False
+            End If
             If streamw IsNot Nothing Then
                 streamw.Close()
             End If

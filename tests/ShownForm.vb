@@ -121,9 +121,21 @@ Public Class Peer
     Private ReadOnly listener As New TcpListener(IPAddress.Loopback, 0)
     Private reader As StreamReader
     Private writer As StreamWriter
+    Private filler As TcpClient
 
-    Public Sub New()
-        listener.Start()
+    ''' <param name="bHold">Fills the accept queue with one connection, so that a connect stays pending until Release.</param>
+    Public Sub New(Optional ByVal bHold As Boolean = False)
+        If Not bHold Then
+            listener.Start()
+            Return
+        End If
+        listener.Start(0)
+        filler = New TcpClient("127.0.0.1", Port)
+    End Sub
+
+    Public Sub Release()
+        filler.Close()
+        listener.AcceptTcpClient().Close()
     End Sub
 
     Public ReadOnly Property Port As Integer

@@ -1,6 +1,7 @@
 Imports System.ComponentModel
 Imports System.Diagnostics
 Imports System.IO
+Imports System.Threading
 
 Public Class WindowTests
     Private Const WM_SETTEXT As Integer = &HC
@@ -91,9 +92,14 @@ Public Class WindowTests
 
     <Fact>
     Public Sub TrayClick_BringsTheWindowForward_AndAsksForTheLastActivity()
-        Dim peer As New Peer()
+        Dim peer As New Peer(bHold:=True)
 
         Using f As New ShownForm("127.0.0.1", peer.Port, AddressOf peer.Close)
+            ' A click while the first connect is pending leaves that attempt running.
+            f.Raise(f.Form.ni, "OnClick", EventArgs.Empty)
+            Thread.Sleep(1000)
+            Assert.Equal("Verbindung zu 127.0.0.1 wird hergestellt...", f.Status())
+            peer.Release()
             peer.Register("A|1")
             f.WaitForStatus("letzte Aktivität: A")
             f.Run(Sub() f.Form.Close())
