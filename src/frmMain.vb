@@ -3,7 +3,7 @@ Imports System.Net.Sockets
 Imports System.IO
 
 Partial Public Class frmMain
-    Const bMaskInternalNumer As Boolean = False ' Nebenstellen-Nummer 
+    Const bMaskInternalNumber As Boolean = False ' Nebenstellen-Nummer 
 
     Const sHinweisPort As String = "Bitte überprüfen Sie die Port-Einstellung."
     Const sHinweisEinstellungen As String = "Die TAPI-Aktivitätsanzeige muss aktiviert sein (TAPI-Einstellungen)."
@@ -284,7 +284,7 @@ INITEND:
 
         Dim sActivityInfoArr() As String
         Dim sActivity As String
-        Dim sInternalNumer As String
+        Dim sInternalNumber As String
 
         sActivityInfoArr = sActivityInfo.Split("|"c)
         sActivity = sActivityInfoArr(0)
@@ -295,12 +295,12 @@ INITEND:
         lblStatus.Text = "letzte Aktivität: " & sActivity
 
         ' Beschriftung für Telefonnummer anpassen:
-        sInternalNumer = sActivityInfoArr(1)
-        If (sInternalNumer = "") Then
-            sInternalNumer = "-"
+        sInternalNumber = sActivityInfoArr(1)
+        If (sInternalNumber = "") Then
+            sInternalNumber = "-"
         End If
 
-        lblInternalNumber.Text = "Nebenstelle: " & sInternalNumer
+        lblInternalNumber.Text = "Nebenstelle: " & sInternalNumber
         ' The label is AutoSize, so its Width already fits the new text; this aligns its right
         ' edge with the separator line.
         lblInternalNumber.Left = lblLineError.Right - lblInternalNumber.Width
