@@ -80,7 +80,6 @@ Partial Public Class frmMain
         If bOnShutdown Then
             Return
         End If
-        Dim sException As SocketException
 
         If (sTAPIServer = "") Or (sPort = "") Then
             Invoke(Sub() SetEventLabelVisible(False))
@@ -146,10 +145,9 @@ Partial Public Class frmMain
                 Invoke(Sub() SetStatusText("Verbindung mit " & sTAPIServer & " fehlgeschlagen."))
             End If
         Catch ex As SocketException
-            sException = ex
             Invoke(Sub() SetEventLabelVisible(False))
 
-            If sException.ErrorCode = 11001 Then ' unknown host
+            If ex.ErrorCode = SocketError.HostNotFound Then
                 Invoke(Sub() SetStatusText("Verbindung mit " & sTAPIServer & " fehlgeschlagen." & vbCrLf & vbCrLf & "Der angegebene TAPI-Server ist unbekannt."))
             Else
                 Invoke(Sub() SetStatusText("Verbindung mit " & sTAPIServer & " fehlgeschlagen." & vbCrLf & vbCrLf & sHinweisPort & vbCrLf & sHinweisEinstellungen))
