@@ -596,10 +596,7 @@ INITEND:
     End Sub
 
     Private Sub ReadSettings()
-        Dim sIniFile As String
-
-        sIniFile = cSettings.GetAppDataPath() & "TAPI.ini"
-        cSettings.sINI_File = sIniFile
+        cSettings.sINI_File = cSettings.GetAppDataPath() & "TAPI.ini"
         txtTAPIServer.Text = cSettings.GetIniItem("ActivityMonitor_Server", "Client")
         txtPort.Text = cSettings.GetIniItem("ActivityMonitor_Port", "Client")
 
@@ -614,10 +611,7 @@ INITEND:
     End Sub
 
     Private Function SaveSettings() As Boolean
-        Dim sIniFile As String
-
-        sIniFile = cSettings.GetAppDataPath() & "TAPI.ini"
-        cSettings.sINI_File = sIniFile
+        cSettings.sINI_File = cSettings.GetAppDataPath() & "TAPI.ini"
 
         ' Reset first, so the flag reflects only these two writes.
         cSettings.bError = False
@@ -688,7 +682,7 @@ INITEND:
         Try
             fvi = FileVersionInfo.GetVersionInfo(Application.ExecutablePath)
             ' On failure the text stays " [unbekannt]".
-            sVersion = CStr(fvi.ProductMajorPart) & "." & CStr(fvi.ProductMinorPart)
+            sVersion = fvi.ProductMajorPart & "." & fvi.ProductMinorPart
         Catch
         End Try
 
